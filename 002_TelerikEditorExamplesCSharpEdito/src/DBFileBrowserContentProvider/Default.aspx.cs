@@ -1,0 +1,39 @@
+using System;
+using System.ComponentModel;
+namespace Telerik.EditorExamplesCSharp.Editor.Examples.DBFileBrowserContentProvider
+{
+    using Telerik.QuickStart;
+    using Telerik.WebControls;
+
+	public class DefaultCS : XhtmlPage
+	{
+		protected RadEditor RadEditor1;
+
+		private void Page_Load (object sender, System.EventArgs e)
+		{
+			if (!IsPostBack)
+				RadEditor1.FileBrowserContentProviderTypeName = typeof(DBContentProvider).AssemblyQualifiedName;
+		}
+
+		#region Web Form Designer generated code
+		override protected void OnInit(EventArgs e)
+		{
+			//
+			// CODEGEN: This call is required by the ASP.NET Web Form Designer.
+			//
+			InitializeComponent();
+			base.OnInit(e);
+		}
+		
+		/// <summary>
+		/// Required method for Designer support - do not modify
+		/// the contents of this method with the code editor.
+		/// </summary>
+		private void InitializeComponent()
+		{    
+			this.Load += new System.EventHandler(this.Page_Load);
+
+		}
+		#endregion
+	}
+}

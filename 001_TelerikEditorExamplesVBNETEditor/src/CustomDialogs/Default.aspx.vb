@@ -7,7 +7,7 @@ Namespace CustomDialogs
 		Public Shared ReadOnly Property ConnectionString() As String
 			Get
 				Return "Provider=Microsoft.Jet.OLEDB.4.0;" & _
-					   "Data Source=" & HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath & "\Editor\Examples\CustomDialogs\ImagesDB.mdb") & ";" & _
+					   "Data Source=" & HttpContext.Current.Server.MapPath(HttpContext.Current.Request.ApplicationPath & "/Editor/Examples/CustomDialogs/ImagesDB.mdb") & ";" & _
 					   "User ID=;" & _
 					   "Password=;"
 			End Get

@@ -25,10 +25,10 @@ Namespace Skinning
 
 			Dim skinDir As DirectoryInfo
 			Dim SkinList As New ArrayList
-			' Every subfolder of the skins folder is offered as a skin, and the item values come
-			' from each DirectoryInfo's string form.
+			' Every subfolder of the skins folder is offered as a skin, and the item values are
+			' the folder names.
 			For Each skinDir In unpackedSkinsDir.GetDirectories()
-				SkinList.Add(skinDir)
+				SkinList.Add(skinDir.Name)
 			Next
 
 			Me.RadioButtonList1.DataSource = SkinList

@@ -58,7 +58,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.SaveInDatabase
 		private OleDbConnection CreateConnection()
 		{
 			OleDbConnection conn = new OleDbConnection();
-			conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Request.MapPath(TemplateSourceDirectory + "\\News.mdb") + ";User ID=;Password=;";
+			conn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Request.MapPath(TemplateSourceDirectory + "/News.mdb") + ";User ID=;Password=;";
 			conn.Open();
 			return conn;
 		}

@@ -1,0 +1,8 @@
+<%@ Page AutoEventWireup="false" Inherits="Telerik.EditorExamplesVBNET.Editor.Examples.ContextMenus.DefaultVB" %>
+<html>
+<body>
+	<form id="Form1" runat="server">
+		<rad:RadEditor ID="RadEditor1" runat="server" Html="Right-click the content to open its context menus." />
+	</form>
+</body>
+</html>

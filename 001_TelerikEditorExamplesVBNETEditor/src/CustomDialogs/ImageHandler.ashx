@@ -1,0 +1,1 @@
+<%@ WebHandler Class="Telerik.EditorExamplesVBNET.Editor.Examples.CustomDialogs.ImageHandler" %>

@@ -1,0 +1,1 @@
+<%@ WebHandler Class="Telerik.EditorExamplesCSharp.Editor.Examples.DBFileBrowserContentProvider.ItemHandler" %>

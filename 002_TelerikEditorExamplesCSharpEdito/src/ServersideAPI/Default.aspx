@@ -1,0 +1,8 @@
+<%@ Page AutoEventWireup="false" Inherits="Telerik.EditorExamplesCSharp.Editor.Examples.ServersideAPI.DefaultCS" %>
+<html>
+<body>
+	<form id="Form1" runat="server">
+		<rad:RadEditor ID="RadEditor1" runat="server" Html="This editor is set up from the page's code." />
+	</form>
+</body>
+</html>

@@ -42,8 +42,7 @@ namespace System.Data.OleDb
 
 	public class OleDbParameter
 	{
-		public OleDbParameter(string name, object value) { ParameterName = name; Value = value; }
-		public string ParameterName { get; set; }
+		public OleDbParameter(string name, object value) { Value = value; }
 		public object Value { get; set; }
 		public OleDbType OleDbType { get; set; }
 	}

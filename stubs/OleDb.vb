@@ -45,11 +45,9 @@ Namespace Global.System.Data.OleDb
 
 	Public Class OleDbParameter
 		Public Sub New(ByVal name As String, ByVal value As Object)
-			ParameterName = name
 			Me.Value = value
 		End Sub
 
-		Public Property ParameterName As String
 		Public Property Value As Object
 		Public Property OleDbType As OleDbType
 	End Class

@@ -31,6 +31,20 @@ Public Class Site
 		Return Upload(Nothing, Nothing, fields)
 	End Function
 
+	''' <summary>
+	''' Changes a field that posts back on change, as a user's click or choice does.
+	''' </summary>
+	Public Function Change(ByVal name As String, ByVal value As String) As String
+		Return Post("__EVENTTARGET", name, name, value)
+	End Function
+
+	''' <summary>
+	''' Types this content into the editor and presses its Submit button.
+	''' </summary>
+	Public Function Submit(ByVal editor As String, ByVal content As String) As String
+		Return Post(editor, content, editor & "_Submit", "Submit")
+	End Function
+
 	Public Function Upload(ByVal fileName As String, ByVal file As Byte(), ByVal ParamArray fields As String()) As String
 		Dim form As New Dictionary(Of String, String)
 		For Each m As Match In Regex.Matches(Html, "<input\b[^>]*>|<textarea\b[^>]*>[^<]*|<select\b.*?</select>", RegexOptions.Singleline)

@@ -11,14 +11,14 @@ Public Class Tests
 		Assert.Contains("/EditorExamplesVB/RadControls/Editor/Skins/Default/Editor.css", site.Html)
 		Assert.Contains("<button type=""button"">Bold</button>", site.Html)
 		Assert.Equal("Right-click the content to open its context menus.", site.Editor("RadEditor1"))
-		site.Post("RadEditor1", "typed text", "RadEditor1_Submit", "Submit")
+		site.Submit("RadEditor1", "typed text")
 		Assert.Equal("typed text", site.Editor("RadEditor1"))
 	End Sub
 
 	<Fact>
 	Public Sub ContentFiltersInForceFilterPostedContent()
 		Dim site As New Site("ContentFilters/Default.aspx")
-		site.Post("RadEditor1", "<P><FONT face=""Arial"" color=""red"" size=""4"">x</FONT><BR><IMG src=""i.gif""><SCRIPT>s()</SCRIPT></P>", "RadEditor1_Submit", "Submit")
+		site.Submit("RadEditor1", "<P><FONT face=""Arial"" color=""red"" size=""4"">x</FONT><BR><IMG src=""i.gif""><SCRIPT>s()</SCRIPT></P>")
 		Assert.Equal("<p><span style=""font-family: Arial; color: red; font-size: large;"">x</span><br /><img src=""i.gif"" /></p>", site.Editor("RadEditor1"))
 	End Sub
 
@@ -27,12 +27,12 @@ Public Class Tests
 		Dim site As New Site("ContentFilters/Default.aspx")
 		Assert.Contains("value=""http://127.0.0.1""", site.Html)
 		site.Post("cbStripAbsoluteAnchorPaths", "on", "txtAnchorPathToStrip", "http://a.example", "cbStripAbsoluteImagesPaths", "on", "txtImagesPathToStrip", "http://i.example", "btnApply", "Apply")
-		site.Post("RadEditor1", "<a href=""http://a.example/p.htm""><img src=""http://i.example/i.gif"" /></a>", "RadEditor1_Submit", "Submit")
+		site.Submit("RadEditor1", "<a href=""http://a.example/p.htm""><img src=""http://i.example/i.gif"" /></a>")
 		Assert.Equal("<a href=""/p.htm""><img src=""/i.gif"" /></a>", site.Editor("RadEditor1"))
 		site.Post("cbStripAbsoluteAnchorPaths", Nothing, "cbStripAbsoluteImagesPaths", Nothing, "cbConvertTagToLower", Nothing, "cbConvertFontToSpan", Nothing,
 			"cbConvertToXhtml", Nothing, "cbAllowScripts", "on", "btnApply", "Apply")
 		Dim typed As String = "<A href=""http://a.example/p.htm""><FONT size=""2"">x</FONT><BR></A><script>s()</script>"
-		site.Post("RadEditor1", typed, "RadEditor1_Submit", "Submit")
+		site.Submit("RadEditor1", typed)
 		Assert.Equal(typed, site.Editor("RadEditor1"))
 	End Sub
 
@@ -46,7 +46,7 @@ Public Class Tests
 	<Fact>
 	Public Sub LocalizationSetsTheLanguage()
 		Dim site As New Site("Localization/Default.aspx")
-		site.Post("__EVENTTARGET", "RadioButtonListLanguage", "RadioButtonListLanguage", "de-DE")
+		site.Change("RadioButtonListLanguage", "de-DE")
 		Assert.Contains("lang=""de-DE""", site.Html)
 		Assert.Contains(">de-DE</span>", site.Html)
 	End Sub
@@ -55,10 +55,10 @@ Public Class Tests
 	Public Sub SaveInDatabaseAddsUpdatesAndDeletesNews()
 		Dim text As String = "news " & Unique()
 		Dim site As New Site("SaveInDatabase/Default.aspx")
-		site.Post("NewsEditor", text, "NewsEditor_Submit", "Submit")
+		site.Submit("NewsEditor", text)
 		site.Post("__EVENTTARGET", site.Target(text, "Edit"))
 		Assert.Equal(text, site.Editor("NewsEditor"))
-		site.Post("NewsEditor", text & " changed", "NewsEditor_Submit", "Submit")
+		site.Submit("NewsEditor", text & " changed")
 		Assert.Single(Regex.Matches(site.Html, text))
 		Assert.Contains(text & " changed", site.Html)
 		site.Post("__EVENTTARGET", site.Target(text, "Delete"))
@@ -88,7 +88,7 @@ Public Class Tests
 		Dim site As New Site("Skinning/Default.aspx")
 		Assert.Contains("value=""Default"" checked=""checked""", site.Html)
 		Assert.Contains("<img src='thumbnails/Sunset.gif'", site.Html)
-		site.Post("__EVENTTARGET", "RadioButtonList1", "RadioButtonList1", "Sunset")
+		site.Change("RadioButtonList1", "Sunset")
 		Assert.Contains("value=""Sunset"" checked=""checked""", site.Html)
 		Assert.Contains("href=""/EditorExamplesVB/RadControls/Editor/Skins/Sunset/Editor.css""", site.Html)
 		Assert.True(site.Client.GetAsync(Site.Root & "Skinning/thumbnails/Sunset.gif").Result.IsSuccessStatusCode)
@@ -99,11 +99,11 @@ Public Class Tests
 		Dim site As New Site("SpellcheckerTypes/Default.aspx")
 		Dim tools As Func(Of String) = Function() String.Join(",", Regex.Matches(site.Html, "<button type=""button"">(\w+)</button>").Select(Function(m) m.Groups(1).Value))
 		Assert.Equal("Bold,Italic,Underline,SpellCheck", tools())
-		site.Post("__EVENTTARGET", "AjaxCheckBox", "AjaxCheckBox", "on")
+		site.Change("AjaxCheckBox", "on")
 		Assert.Equal("Bold,Italic,Underline,AjaxSpellCheck", tools())
-		site.Post("__EVENTTARGET", "LanguageCheckBox", "LanguageCheckBox", "on")
+		site.Change("LanguageCheckBox", "on")
 		Assert.Equal("Bold,Italic,Underline,AjaxSpellCheck,SpellCheckLanguage", tools())
-		site.Post("__EVENTTARGET", "AjaxCheckBox", "AjaxCheckBox", Nothing)
+		site.Change("AjaxCheckBox", Nothing)
 		Assert.Equal("Bold,Italic,Underline,SpellCheck,SpellCheckLanguage", tools())
 	End Sub
 
@@ -111,7 +111,7 @@ Public Class Tests
 	Public Sub ToolbarModeSetsAllThreeEditors()
 		Dim site As New Site("ToolbarMode/Default.aspx")
 		Assert.Equal(3, Regex.Matches(site.Html, "data-toolbarmode=""ShowOnFocus""").Count)
-		site.Post("__EVENTTARGET", "ChooseToolbarMode", "ChooseToolbarMode", "Floating")
+		site.Change("ChooseToolbarMode", "Floating")
 		Assert.Equal(3, Regex.Matches(site.Html, "data-toolbarmode=""Floating""").Count)
 	End Sub
 

@@ -18,7 +18,7 @@ public class FileBrowserTests
 		Assert.DoesNotContain("notes.txt", site.Html);
 		Assert.Equal(Gif, site.Client.GetByteArrayAsync(Site.Root + "DBFileBrowserContentProvider/" + link).Result);
 		site.Post("RadEditor1_fbMode", "ListView");
-		Assert.Contains(link + "\">dot.gif</a>", site.Html);
+		Assert.Contains(link + "\">dot.gif</a> " + Gif.Length + " bytes", site.Html);
 		site.Post("RadEditor1_fbPick", "/EditorExamplesCS/Editor/Examples/DBFileBrowserContentProvider/" + link);
 		Assert.Contains("Picked: dot.gif in " + path, site.Html);
 		site.Post("RadEditor1_fbWidth", "4", "RadEditor1_fbHeight", "3", "RadEditor1_fbResize", "/EditorExamplesCS/Editor/Examples/DBFileBrowserContentProvider/" + link);

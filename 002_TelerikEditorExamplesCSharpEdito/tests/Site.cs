@@ -34,6 +34,22 @@ public class Site
 		return Upload(null, null, null, fields);
 	}
 
+	/// <summary>
+	/// Changes a field that posts back on change, as a user's click or choice does.
+	/// </summary>
+	public string Change(string name, string value)
+	{
+		return Post("__EVENTTARGET", name, name, value);
+	}
+
+	/// <summary>
+	/// Types this content into the editor and presses its Submit button.
+	/// </summary>
+	public string Submit(string editor, string content)
+	{
+		return Post(editor, content, editor + "_Submit", "Submit");
+	}
+
 	public string Upload(string field, string fileName, byte[] file, params string[] fields)
 	{
 		Dictionary<string, string> form = new Dictionary<string, string>();

@@ -21,7 +21,7 @@ public class Tests
 		Assert.Contains("/EditorExamplesCS/RadControls/Editor/Skins/Default/Editor.css", site.Html);
 		Assert.Contains("<button type=\"button\">Bold</button>", site.Html);
 		Assert.NotEqual("", site.Editor(editor));
-		site.Post(editor, "typed " + page, editor + "_Submit", "Submit");
+		site.Submit(editor, "typed " + page);
 		Assert.Equal("typed " + page, site.Editor(editor));
 	}
 
@@ -29,12 +29,12 @@ public class Tests
 	public void DefaultToolsPickTheToolsFile()
 	{
 		Site site = new Site("Default/Default.aspx");
-		site.Post("__EVENTTARGET", "RadioButtonListToolsFile", "RadioButtonListToolsFile", "FullSet");
+		site.Change("RadioButtonListToolsFile", "FullSet");
 		Assert.Contains(">StrikeThrough<", site.Html);
-		site.Post("__EVENTTARGET", "RadioButtonListToolsFile", "RadioButtonListToolsFile", "BasicTools");
+		site.Change("RadioButtonListToolsFile", "BasicTools");
 		Assert.Contains("title=\"BasicTools\"", site.Html);
 		Assert.DoesNotContain(">StrikeThrough<", site.Html);
-		site.Post("__EVENTTARGET", "RadioButtonListToolsFile", "RadioButtonListToolsFile", "Default");
+		site.Change("RadioButtonListToolsFile", "Default");
 		Assert.Contains("title=\"MainToolbar\"", site.Html);
 	}
 
@@ -42,13 +42,13 @@ public class Tests
 	public void EditModesShowTheContentEditableReadOnlyOrAlone()
 	{
 		Site site = new Site("EditModes/Default.aspx");
-		site.Post("__EVENTTARGET", "RadioButtonListEditMode", "RadioButtonListEditMode", "NonEditable");
+		site.Change("RadioButtonListEditMode", "NonEditable");
 		Assert.Contains("readonly=\"readonly\">&lt;b&gt;Who may edit", site.Html);
 		Assert.DoesNotContain("RadEditor1_Submit", site.Html);
-		site.Post("__EVENTTARGET", "RadioButtonListEditMode", "RadioButtonListEditMode", "NoPermission");
+		site.Change("RadioButtonListEditMode", "NoPermission");
 		Assert.Contains("<b>Who may edit this content?</b>", site.Html);
 		Assert.DoesNotContain("<textarea", site.Html);
-		site.Post("__EVENTTARGET", "RadioButtonListEditMode", "RadioButtonListEditMode", "Editable");
+		site.Change("RadioButtonListEditMode", "Editable");
 		Assert.Contains("RadEditor1_Submit", site.Html);
 	}
 
@@ -84,7 +84,7 @@ public class Tests
 	public void LocalizationSetsTheLanguage()
 	{
 		Site site = new Site("Localization/Default.aspx");
-		site.Post("__EVENTTARGET", "RadioButtonListLanguage", "RadioButtonListLanguage", "fr-FR");
+		site.Change("RadioButtonListLanguage", "fr-FR");
 		Assert.Contains("lang=\"fr-FR\"", site.Html);
 		Assert.Contains(">fr-FR</span>", site.Html);
 	}
@@ -94,10 +94,10 @@ public class Tests
 	{
 		string text = "news " + Unique();
 		Site site = new Site("SaveInDatabase/Default.aspx");
-		site.Post("NewsEditor", text, "NewsEditor_Submit", "Submit");
+		site.Submit("NewsEditor", text);
 		site.Post("__EVENTTARGET", site.Target(text, "Edit"));
 		Assert.Equal(text, site.Editor("NewsEditor"));
-		site.Post("NewsEditor", text + " changed", "NewsEditor_Submit", "Submit");
+		site.Submit("NewsEditor", text + " changed");
 		Assert.Single(Regex.Matches(site.Html, text));
 		Assert.Contains(text + " changed", site.Html);
 		site.Post("__EVENTTARGET", site.Target(text, "Delete"));

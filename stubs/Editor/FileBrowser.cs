@@ -170,7 +170,7 @@ namespace Telerik.WebControls
 			string path = directory.FullPath != "" ? directory.FullPath : directory.Location + directory.Name;
 			if (!path.EndsWith("/"))
 				path += "/";
-			writer.Write("<li class=\"folder\">{0}{1}<ul>", Button("Open", path, path), Button("DeleteFolder", path, "Delete"));
+			writer.Write("<li class=\"folder\">{0}{1}<ul>", Button("Open", path, path), path == FileBrowserViewPaths.Split(',')[0] ? "" : Button("DeleteFolder", path, "Delete"));
 			foreach (FileItem file in directory.Files)
 				writer.Write("<li class=\"file\"><a href=\"{0}\">{1}</a> {2} bytes {3}{4}</li>", HttpUtility.HtmlAttributeEncode(file.Url),
 					HttpUtility.HtmlEncode(file.Name), file.Length, Button("Pick", file.Url, "Pick"), Button("DeleteFile", file.Tag, "Delete"));

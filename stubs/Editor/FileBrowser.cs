@@ -82,7 +82,8 @@ namespace Telerik.WebControls
 		public string FileBrowserUploadPaths { get { return Get("FileBrowserUploadPaths", ""); } set { ViewState["FileBrowserUploadPaths"] = value; } }
 		public string FileBrowserDeletePaths { get { return Get("FileBrowserDeletePaths", ""); } set { ViewState["FileBrowserDeletePaths"] = value; } }
 
-		private string OpenFolder { get { return Get("OpenFolder", FileBrowserViewPaths.Split(',')[0]); } set { ViewState["OpenFolder"] = value; } }
+		private string ViewPath { get { return FileBrowserViewPaths.Split(',')[0]; } }
+		private string OpenFolder { get { return Get("OpenFolder", ViewPath); } set { ViewState["OpenFolder"] = value; } }
 		private string PickedUrl { get { return Get<string>("PickedUrl", null); } set { ViewState["PickedUrl"] = value; } }
 		private FileBrowserDisplayMode BrowserMode { get { return Get("BrowserMode", FileBrowserDisplayMode.ExplorerTreeView); } set { ViewState["BrowserMode"] = value; } }
 
@@ -151,12 +152,12 @@ namespace Telerik.WebControls
 			writer.Write("<ul class=\"{0}\">", BrowserMode);
 			if (BrowserMode == FileBrowserDisplayMode.ExplorerTreeView)
 			{
-				RenderDirectory(writer, provider.ResolveRootDirectoryAsTree(FileBrowserViewPaths.Split(',')[0]));
+				RenderDirectory(writer, provider.ResolveRootDirectoryAsTree(ViewPath));
 				writer.Write("</ul><ul class=\"OpenFolder\">");
 				RenderDirectory(writer, provider.ResolveDirectory(OpenFolder));
 			}
 			else
-				foreach (DirectoryItem directory in provider.ResolveRootDirectoryAsList(FileBrowserViewPaths.Split(',')[0]))
+				foreach (DirectoryItem directory in provider.ResolveRootDirectoryAsList(ViewPath))
 					RenderDirectory(writer, directory);
 			writer.Write("</ul>");
 			if (PickedUrl != null)
@@ -170,7 +171,7 @@ namespace Telerik.WebControls
 			string path = directory.FullPath != "" ? directory.FullPath : directory.Location + directory.Name;
 			if (!path.EndsWith("/"))
 				path += "/";
-			writer.Write("<li class=\"folder\">{0}{1}<ul>", Button("Open", path, path), path == FileBrowserViewPaths.Split(',')[0] ? "" : Button("DeleteFolder", path, "Delete"));
+			writer.Write("<li class=\"folder\">{0}{1}<ul>", Button("Open", path, path), path == ViewPath ? "" : Button("DeleteFolder", path, "Delete"));
 			foreach (FileItem file in directory.Files)
 				writer.Write("<li class=\"file\"><a href=\"{0}\">{1}</a> {2} bytes {3}{4}</li>", HttpUtility.HtmlAttributeEncode(file.Url),
 					HttpUtility.HtmlEncode(file.Name), file.Length, Button("Pick", file.Url, "Pick"), Button("DeleteFile", file.Tag, "Delete"));

@@ -14,6 +14,7 @@ error_log $run/error.log;
 events {}
 http {
 	access_log off;
+	charset utf-8;
 	client_max_body_size 20m;
 	server {
 		listen 127.0.0.1:$PORT;

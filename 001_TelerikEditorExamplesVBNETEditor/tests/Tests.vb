@@ -10,7 +10,7 @@ Public Class Tests
 		Dim site As New Site("ContextMenus/Default.aspx")
 		Assert.Contains("/EditorExamplesVB/RadControls/Editor/Skins/Default/Editor.css", site.Html)
 		Assert.Contains("<button type=""button"">Bold</button>", site.Html)
-		Assert.Equal("Right-click the content to open its context menus.", site.Editor("RadEditor1"))
+		Assert.Equal("Edit this content and press Submit.", site.Editor("RadEditor1"))
 		site.Submit("RadEditor1", "typed text")
 		Assert.Equal("typed text", site.Editor("RadEditor1"))
 	End Sub
@@ -39,8 +39,11 @@ Public Class Tests
 	<Fact>
 	Public Sub FontsAndFontSizesAreTheOnesTheCodeAdds()
 		Dim site As New Site("FontsAndFontSizes/Default.aspx")
-		Assert.Equal("Arial,Courier,Verdana", site.Options("FontNames"))
-		Assert.Equal("1,4,7", site.Options("FontSizes"))
+		For submits As Integer = 0 To 1
+			If submits = 1 Then site.Submit("RadEditor1", "typed text")
+			Assert.Equal("Arial,Courier,Verdana", site.Options("FontNames"))
+			Assert.Equal("1,4,7", site.Options("FontSizes"))
+		Next
 	End Sub
 
 	<Fact>
@@ -68,19 +71,23 @@ Public Class Tests
 	<Fact>
 	Public Sub ServersideApiShowsEverySetting()
 		Dim site As New Site("ServersideAPI/Default.aspx")
-		Assert.Equal("yellow,pink,aqua", site.Options("Colors"))
-		Assert.Equal("Links class ,Images class ", site.Options("CssClasses"))
-		Assert.Equal("French,English", site.Options("Languages"))
-		Assert.Contains("<option value=""Bottom"">RadEditorStatistics</option><option value=""Module"">RadEditorNodeInspector</option>", site.Html)
-		Assert.Contains("title=""LI""><button type=""button"">Cut</button><button type=""button"">Copy</button><button type=""button"">Paste</button>", site.Html)
-		Assert.Equal("Arial,Arial Narrow,Arial Black", site.Options("FontNames"))
-		Assert.Equal("2,3", site.Options("FontSizes"))
-		Assert.Equal("Clear Formatting,Heading 1,Heading 2,Heading 3", site.Options("Paragraphs"))
-		Assert.Equal("€£¥©®™±≠≤≥÷×∞αβγδεζηθικλμνξοπρςστυφχψω", site.Options("Symbols"))
-		Assert.Contains(">Link 3</a><ul><li><a href=""http://www.vendor.example/demos/aspnet/editor/"">RadEditor</a>", site.Html)
-		Assert.Equal("RadEditor", site.Options("Snippets"))
-		Assert.Equal(String.Join(",", Enumerable.Range(1, 10).Select(Function(i) "Item " & i)), site.Options("MyDropDown1"))
-		Assert.Contains("</select><button type=""button"">Bold</button>", site.Html)
+		Assert.Equal("utf-8", site.Client.GetAsync(site.Url).Result.Content.Headers.ContentType.CharSet)
+		For submits As Integer = 0 To 1
+			If submits = 1 Then site.Submit("RadEditor1", "typed text")
+			Assert.Equal("yellow,pink,aqua", site.Options("Colors"))
+			Assert.Equal("Links class ,Images class ", site.Options("CssClasses"))
+			Assert.Equal("French,English", site.Options("Languages"))
+			Assert.Contains("<option value=""Bottom"">RadEditorStatistics</option><option value=""Module"">RadEditorNodeInspector</option>", site.Html)
+			Assert.Contains("title=""LI""><button type=""button"">Cut</button><button type=""button"">Copy</button><button type=""button"">Paste</button>", site.Html)
+			Assert.Equal("Arial,Arial Narrow,Arial Black", site.Options("FontNames"))
+			Assert.Equal("2,3", site.Options("FontSizes"))
+			Assert.Equal("Clear Formatting,Heading 1,Heading 2,Heading 3", site.Options("Paragraphs"))
+			Assert.Equal("€£¥©®™±≠≤≥÷×∞αβγδεζηθικλμνξοπρςστυφχψω", site.Options("Symbols"))
+			Assert.Contains(">Link 3</a><ul><li><a href=""http://www.vendor.example/demos/aspnet/editor/"">RadEditor</a>", site.Html)
+			Assert.Equal("RadEditor", site.Options("Snippets"))
+			Assert.Equal(String.Join(",", Enumerable.Range(1, 10).Select(Function(i) "Item " & i)), site.Options("MyDropDown1"))
+			Assert.Contains("</select><button type=""button"">Bold</button>", site.Html)
+		Next
 	End Sub
 
 	<Fact>

@@ -76,8 +76,13 @@ public class Tests
 	public void FontsAndFontSizesAreTheOnesTheCodeAdds()
 	{
 		Site site = new Site("FontsAndFontSizes/Default.aspx");
-		Assert.Equal("Arial,Courier,Verdana", site.Options("FontNames"));
-		Assert.Equal("1,4,7", site.Options("FontSizes"));
+		for (int submits = 0; submits < 2; submits++)
+		{
+			if (submits == 1)
+				site.Submit("RadEditor1", "typed text");
+			Assert.Equal("Arial,Courier,Verdana", site.Options("FontNames"));
+			Assert.Equal("1,4,7", site.Options("FontSizes"));
+		}
 	}
 
 	[Fact]
@@ -108,18 +113,24 @@ public class Tests
 	public void ServersideApiShowsEverySetting()
 	{
 		Site site = new Site("ServersideAPI/Default.aspx");
-		Assert.Equal("yellow,pink,aqua", site.Options("Colors"));
-		Assert.Equal("Links class ,Images class ", site.Options("CssClasses"));
-		Assert.Equal("French,English", site.Options("Languages"));
-		Assert.Contains("<option value=\"Bottom\">RadEditorStatistics</option><option value=\"Module\">RadEditorNodeInspector</option>", site.Html);
-		Assert.Contains("title=\"LI\"><button type=\"button\">Cut</button><button type=\"button\">Copy</button><button type=\"button\">Paste</button>", site.Html);
-		Assert.Equal("Arial,Arial Narrow,Arial Black", site.Options("FontNames"));
-		Assert.Equal("2,3", site.Options("FontSizes"));
-		Assert.Equal("Clear Formatting,Heading 1,Heading 2,Heading 3", site.Options("Paragraphs"));
-		Assert.Equal("€£¥©®™±≠≤≥÷×∞αβγδεζηθικλμνξοπρςστυφχψω", site.Options("Symbols"));
-		Assert.Contains(">Link 3</a><ul><li><a href=\"http://www.vendor.example/demos/aspnet/editor/\">RadEditor</a>", site.Html);
-		Assert.Equal("RadEditor", site.Options("Snippets"));
-		Assert.Equal(string.Join(",", Enumerable.Range(1, 10).Select(i => "Item " + i)), site.Options("MyDropDown1"));
-		Assert.Contains("</select><button type=\"button\">Bold</button>", site.Html);
+		Assert.Equal("utf-8", site.Client.GetAsync(site.Url).Result.Content.Headers.ContentType.CharSet);
+		for (int submits = 0; submits < 2; submits++)
+		{
+			if (submits == 1)
+				site.Submit("RadEditor1", "typed text");
+			Assert.Equal("yellow,pink,aqua", site.Options("Colors"));
+			Assert.Equal("Links class ,Images class ", site.Options("CssClasses"));
+			Assert.Equal("French,English", site.Options("Languages"));
+			Assert.Contains("<option value=\"Bottom\">RadEditorStatistics</option><option value=\"Module\">RadEditorNodeInspector</option>", site.Html);
+			Assert.Contains("title=\"LI\"><button type=\"button\">Cut</button><button type=\"button\">Copy</button><button type=\"button\">Paste</button>", site.Html);
+			Assert.Equal("Arial,Arial Narrow,Arial Black", site.Options("FontNames"));
+			Assert.Equal("2,3", site.Options("FontSizes"));
+			Assert.Equal("Clear Formatting,Heading 1,Heading 2,Heading 3", site.Options("Paragraphs"));
+			Assert.Equal("€£¥©®™±≠≤≥÷×∞αβγδεζηθικλμνξοπρςστυφχψω", site.Options("Symbols"));
+			Assert.Contains(">Link 3</a><ul><li><a href=\"http://www.vendor.example/demos/aspnet/editor/\">RadEditor</a>", site.Html);
+			Assert.Equal("RadEditor", site.Options("Snippets"));
+			Assert.Equal(string.Join(",", Enumerable.Range(1, 10).Select(i => "Item " + i)), site.Options("MyDropDown1"));
+			Assert.Contains("</select><button type=\"button\">Bold</button>", site.Html);
+		}
 	}
 }

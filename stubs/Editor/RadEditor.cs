@@ -24,6 +24,8 @@ namespace Telerik.WebControls
 		private NameValueCollection posted;
 
 		private T Get<T>(string key, T value) { object o = ViewState[key]; return o == null ? value : (T)o; }
+		// A list or collection that the page fills is kept in the view state too, so it is there again after a postback.
+		private T Keep<T>(string key, T value) { object o = ViewState[key]; if (o == null) ViewState[key] = o = value; return (T)o; }
 
 		public string Html { get { return Get("Html", ""); } set { ViewState["Html"] = value; } }
 		public string Skin { get { return Get("Skin", "Default"); } set { ViewState["Skin"] = value; } }
@@ -43,18 +45,18 @@ namespace Telerik.WebControls
 		public string AnchorPathToStrip { get { return Get("AnchorPathToStrip", ""); } set { ViewState["AnchorPathToStrip"] = value; } }
 		public string ImagesPathToStrip { get { return Get("ImagesPathToStrip", ""); } set { ViewState["ImagesPathToStrip"] = value; } }
 
-		public readonly List<string> FontNames = new List<string>();
-		public readonly List<int> FontSizes = new List<int>();
-		public readonly List<string> Colors = new List<string>();
-		public readonly List<string> Symbols = new List<string>();
-		public readonly NameValueCollection CssClasses = new NameValueCollection();
-		public readonly NameValueCollection Languages = new NameValueCollection();
-		public readonly NameValueCollection Paragraphs = new NameValueCollection();
-		public readonly NameValueCollection Snippets = new NameValueCollection();
-		public readonly List<Module> Modules = new List<Module>();
-		public readonly List<RadEditorUtils.ContextMenu> ContextMenus = new List<RadEditorUtils.ContextMenu>();
-		public readonly List<Toolbar> Toolbars = new List<Toolbar>();
-		public readonly Link Links = new Link("", "");
+		public List<string> FontNames { get { return Keep("FontNames", new List<string>()); } }
+		public List<int> FontSizes { get { return Keep("FontSizes", new List<int>()); } }
+		public List<string> Colors { get { return Keep("Colors", new List<string>()); } }
+		public List<string> Symbols { get { return Keep("Symbols", new List<string>()); } }
+		public NameValueCollection CssClasses { get { return Keep("CssClasses", new NameValueCollection()); } }
+		public NameValueCollection Languages { get { return Keep("Languages", new NameValueCollection()); } }
+		public NameValueCollection Paragraphs { get { return Keep("Paragraphs", new NameValueCollection()); } }
+		public NameValueCollection Snippets { get { return Keep("Snippets", new NameValueCollection()); } }
+		public List<Module> Modules { get { return Keep("Modules", new List<Module>()); } }
+		public List<RadEditorUtils.ContextMenu> ContextMenus { get { return Keep("ContextMenus", new List<RadEditorUtils.ContextMenu>()); } }
+		public List<Toolbar> Toolbars { get { return Keep("Toolbars", new List<Toolbar>()); } }
+		public Link Links { get { return Keep("Links", new Link("", "")); } }
 
 		public bool LoadPostData(string postDataKey, NameValueCollection values)
 		{

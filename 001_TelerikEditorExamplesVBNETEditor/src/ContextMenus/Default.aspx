@@ -2,7 +2,7 @@
 <html>
 <body>
 	<form id="Form1" runat="server">
-		<rad:RadEditor ID="RadEditor1" runat="server" Html="Right-click the content to open its context menus." />
+		<rad:RadEditor ID="RadEditor1" runat="server" Html="Edit this content and press Submit." />
 	</form>
 </body>
 </html>

@@ -5,16 +5,18 @@ Namespace FontsAndFontSizes
 		Protected RadEditor1 As Telerik.WebControls.RadEditor
 
 		''' <summary>
-		''' Runs on every request, not only the first, and adds names and sizes without clearing the
-		''' lists.
+		''' Runs on the first request only; the editor keeps the names and sizes it adds across
+		''' postbacks.
 		''' </summary>
 		Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-			RadEditor1.FontNames.Add("Arial")
-			RadEditor1.FontNames.Add("Courier")
-			RadEditor1.FontNames.Add("Verdana")
-			RadEditor1.FontSizes.Add(1)
-			RadEditor1.FontSizes.Add(4)
-			RadEditor1.FontSizes.Add(7)
+			If Not Page.IsPostBack Then
+				RadEditor1.FontNames.Add("Arial")
+				RadEditor1.FontNames.Add("Courier")
+				RadEditor1.FontNames.Add("Verdana")
+				RadEditor1.FontSizes.Add(1)
+				RadEditor1.FontSizes.Add(4)
+				RadEditor1.FontSizes.Add(7)
+			End If
 		End Sub
 
 	#Region " Web Form Designer Generated Code "

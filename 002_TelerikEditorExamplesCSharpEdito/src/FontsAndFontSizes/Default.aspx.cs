@@ -17,13 +17,16 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.FontsAndFontSizes
 
 		private void Page_Load(object sender, System.EventArgs e)
 		{		
-			RadEditor1.FontNames.Add("Arial");
-			RadEditor1.FontNames.Add("Courier");
-			RadEditor1.FontNames.Add("Verdana");
-			
-			RadEditor1.FontSizes.Add(1);
-			RadEditor1.FontSizes.Add(4);
-			RadEditor1.FontSizes.Add(7);
+			if (!Page.IsPostBack)
+			{
+				RadEditor1.FontNames.Add("Arial");
+				RadEditor1.FontNames.Add("Courier");
+				RadEditor1.FontNames.Add("Verdana");
+				
+				RadEditor1.FontSizes.Add(1);
+				RadEditor1.FontSizes.Add(4);
+				RadEditor1.FontSizes.Add(7);
+			}
 		}
 
 		#region Web Form Designer generated code

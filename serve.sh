@@ -33,7 +33,7 @@ mono=$!
 nginx -c $run/nginx.conf -p $run &
 web=$!
 trap 'kill $web $mono 2>/dev/null; wait' EXIT
-echo "Serving http://127.0.0.1:$PORT/EditorExamplesVB/ and http://127.0.0.1:$PORT/EditorExamplesCS/"
+echo "Serving http://127.0.0.1:$PORT/EditorExamplesVB/Editor/Examples/ContentFilters/Default.aspx and http://127.0.0.1:$PORT/EditorExamplesCS/Editor/Examples/Overview/Default.aspx (README.md lists the other pages)"
 if [ "$1" != test ]; then
 	wait
 	exit

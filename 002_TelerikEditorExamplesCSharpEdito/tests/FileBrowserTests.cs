@@ -23,6 +23,7 @@ public class FileBrowserTests
 		Assert.Contains("Picked: dot.gif in " + path, site.Html);
 		site.Post("RadEditor1_fbWidth", "4", "RadEditor1_fbHeight", "3", "RadEditor1_fbResize", "/EditorExamplesCS/Editor/Examples/DBFileBrowserContentProvider/" + link);
 		Assert.Contains(">dot_4x3.gif</a>", site.Html);
+		Assert.Equal("GIF8", System.Text.Encoding.ASCII.GetString(site.Client.GetByteArrayAsync(Site.Root + "DBFileBrowserContentProvider/" + link.Replace("dot.gif", "dot_4x3.gif")).Result, 0, 4));
 		site.Post("RadEditor1_fbDeleteFile", path + "dot.gif");
 		Assert.DoesNotContain(">dot.gif</a>", site.Html);
 		Assert.Contains(">dot_4x3.gif</a>", site.Html);

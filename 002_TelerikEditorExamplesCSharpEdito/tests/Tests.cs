@@ -1,3 +1,4 @@
+using System.Diagnostics;
 using System.Text.RegularExpressions;
 
 public class Tests
@@ -107,6 +108,16 @@ public class Tests
 		Assert.Contains(text + " changed", site.Html);
 		site.Post("__EVENTTARGET", site.Target(text, "Delete"));
 		Assert.DoesNotContain(text, site.Html);
+		// While another program holds the database's write lock, a submit answers with an error and saves nothing.
+		using (Process sqlite = Process.Start(new ProcessStartInfo("sqlite3", Path.Combine(AppContext.BaseDirectory, "../../../../app/Editor/Examples/SaveInDatabase/News.mdb")) { RedirectStandardInput = true, RedirectStandardOutput = true }))
+		{
+			sqlite.StandardInput.WriteLine("BEGIN IMMEDIATE;");
+			sqlite.StandardInput.WriteLine("SELECT 'locked';");
+			sqlite.StandardOutput.ReadLine();
+			Assert.Throws<Xunit.Sdk.TrueException>(() => site.Submit("NewsEditor", text));
+			sqlite.StandardInput.Close();
+		}
+		Assert.DoesNotContain(text, new Site("SaveInDatabase/Default.aspx").Html);
 	}
 
 	[Fact]

@@ -56,7 +56,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.DBFileBrowserContentProvi
 		{
 			_itemHandlerPath = ConfigurationSettings.AppSettings["Telerik.WebControls.EditorExamples.ItemHandler"];
 			if (_itemHandlerPath.StartsWith("~/"))
-				_itemHandlerPath = HttpContext.Current.Request.ApplicationPath + _itemHandlerPath.Substring(1);
+				_itemHandlerPath = HttpContext.Current.Request.ApplicationPath.TrimEnd('/') + _itemHandlerPath.Substring(1);
 
 			/* SelectedItemTag cannot be converted back to virtual item path in advance because the page is not known yet, so it needs to be converted separately later. */
 			if (SelectedItemTag != null && SelectedItemTag != String.Empty)
@@ -302,7 +302,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.DBFileBrowserContentProvi
 
 			//Generate the file as a temporary one.
 			string tempFileName = Path.GetTempFileName();
-			bitmap.Save(tempFileName);
+			bitmap.Save(tempFileName, format);
 
 			//Create a byte array that will later be stored in the database.
 			byte[] image;
@@ -317,7 +317,11 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.DBFileBrowserContentProvi
 			if (File.Exists(tempFileName))
 				File.Delete(tempFileName);
 
-			DataServer.CreateItem(name, dirPath, "image/gif", false, image.Length, image);
+			string mimeType = null;
+			foreach (ImageCodecInfo codec in ImageCodecInfo.GetImageEncoders())
+				if (codec.FormatID == format.Guid)
+					mimeType = codec.MimeType;
+			DataServer.CreateItem(name, dirPath, mimeType, false, image.Length, image);
             return String.Empty;
 		}
 	

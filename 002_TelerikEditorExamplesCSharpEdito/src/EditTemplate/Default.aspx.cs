@@ -77,8 +77,14 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.EditTemplate
 			OleDbConnection conn = CreateConnection();
 			OleDbCommand command = new OleDbCommand("DELETE FROM News WHERE NewsID = @nid", conn);
 			command.Parameters.Add("@nid", Id);
-			command.ExecuteNonQuery();
- 			conn.Close();
+			try
+			{
+				command.ExecuteNonQuery();
+			}
+			finally
+			{
+				conn.Close();
+			}
 
 			ReadAllRecords();
 		}
@@ -99,6 +105,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.EditTemplate
 			}
 			catch (Exception ex)
 			{
+				conn.Close();
 				throw new Exception("If you encounter problems, make sure the ASPNET system process has write privileges for the directory.", ex);
 			}
 			conn.Close();

@@ -31,26 +31,26 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.SaveInDatabase
 			OleDbConnection conn = CreateConnection();
 			OleDbCommand command = null;		
 		
-			if (this.EditedNews.Value != string.Empty)
-			{			
-				command = new OleDbCommand("UPDATE News SET NewsDate = Now(), NewsText = @content WHERE NewsID = @nid", conn);
-				command.Parameters.Add("content", this.NewsEditor.Html);
-				command.Parameters.Add("nid", Convert.ToInt32(EditedNews.Value));				
-			 }
-			else
-			{
-				command = new OleDbCommand("INSERT INTO News (NewsDate, NewsText) VALUES (Now(), @content)", conn);
-				command.Parameters.Add("content", this.NewsEditor.Html);				
-			}
-
 			try
 			{
+				if (this.EditedNews.Value != string.Empty)
+				{			
+					command = new OleDbCommand("UPDATE News SET NewsDate = Now(), NewsText = @content WHERE NewsID = @nid", conn);
+					command.Parameters.Add("content", this.NewsEditor.Html);
+					command.Parameters.Add("nid", Convert.ToInt32(EditedNews.Value));				
+				 }
+				else
+				{
+					command = new OleDbCommand("INSERT INTO News (NewsDate, NewsText) VALUES (Now(), @content)", conn);
+					command.Parameters.Add("content", this.NewsEditor.Html);				
+				}
+
 				command.ExecuteNonQuery();
 			}
-			catch
+			finally
 			{
+				conn.Close(); 
 			}
-			conn.Close(); 
 			Response.Redirect(Request.Url.PathAndQuery);
 		}
 
@@ -72,8 +72,14 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.SaveInDatabase
 			{
 				OleDbCommand command = new OleDbCommand("DELETE FROM News WHERE NewsID = @nid", conn);			
 				command.Parameters.Add("nid", ((TableRow)args.Item).Cells[0].Text);
-				command.ExecuteNonQuery();
-				conn.Close(); 
+				try
+				{
+					command.ExecuteNonQuery();
+				}
+				finally
+				{
+					conn.Close(); 
+				}
 			}
 			else if (args.CommandName == "Edit")
 			{

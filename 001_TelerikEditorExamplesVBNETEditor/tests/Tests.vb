@@ -66,6 +66,15 @@ Public Class Tests
 		Assert.Contains(text & " changed", site.Html)
 		site.Post("__EVENTTARGET", site.Target(text, "Delete"))
 		Assert.DoesNotContain(text, site.Html)
+		' While another program holds the database's write lock, a submit answers with an error and saves nothing.
+		Using sqlite As Process = Process.Start(New ProcessStartInfo("sqlite3", IO.Path.Combine(AppContext.BaseDirectory, "../../../../app/Editor/Examples/SaveInDatabase/News.mdb")) With {.RedirectStandardInput = True, .RedirectStandardOutput = True})
+			sqlite.StandardInput.WriteLine("BEGIN IMMEDIATE;")
+			sqlite.StandardInput.WriteLine("SELECT 'locked';")
+			sqlite.StandardOutput.ReadLine()
+			Assert.Throws(Of Xunit.Sdk.TrueException)(Function() site.Submit("NewsEditor", text))
+			sqlite.StandardInput.Close()
+		End Using
+		Assert.DoesNotContain(text, New Site("SaveInDatabase/Default.aspx").Html)
 	End Sub
 
 	<Fact>

@@ -70,7 +70,9 @@ Namespace CustomDialogs
 				connection.Close()
 			End Try
 			If Not (ExistResult Is Nothing) Then
-				Dim ThumbnailParam As New OleDbParameter("@Thumbnail", GetByteArray(GetThumbnail(image)))
+				Dim Thumbnail As Image = GetThumbnail(image)
+				Dim ThumbnailParam As New OleDbParameter("@Thumbnail", GetByteArray(Thumbnail))
+				Thumbnail.Dispose()
 				Dim FullImageParam As New OleDbParameter("@FullImage", GetByteArray(image))
 				ExistsCommand.Parameters.Clear()
 				ExistsCommand.Parameters.Add(ThumbnailParam)
@@ -288,6 +290,7 @@ Namespace CustomDialogs
 			End Try
 
 			IsError = Not SaveImageToDb(NewImage, Path.GetFileName(htmlIFImage.PostedFile.FileName))
+			NewImage.Dispose()
 
 			If IsError Then
 				SetMessage("A database error occured")
@@ -329,7 +332,7 @@ Namespace CustomDialogs
 		Private Sub gridCurrentImages_OnItemCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs) Handles gridCurrentImages.ItemCommand
 			Select Case e.CommandName
 				Case "Delete"
-					DeleteImage(e.CommandArgument.ToString())
+					SetMessage(If(DeleteImage(e.CommandArgument.ToString()), "", "A database error occured"))
 					StoreCurrentResult(GetCurrentImagesFromDB)
 					BindImagesGrid()
 			End Select

@@ -25,22 +25,22 @@ Namespace SaveInDatabase
 			Dim cnn As OleDbConnection = CreateConnection()
 
 			Dim command As OleDbCommand = Nothing
-			If EditedNews.Value = String.Empty Then
-				' OleDb binds parameters by position, so they are added in the order their
-				' placeholders appear.
-				command = New OleDbCommand("INSERT INTO News (NewsDate, NewsText) VALUES (Now(), @content)", cnn)
-				command.Parameters.Add("content", NewsEditor.Html)
-			Else
-				command = New OleDbCommand("UPDATE News SET NewsDate = Now(), NewsText = @content WHERE NewsID = @nid", cnn)
-				command.Parameters.Add("content", NewsEditor.Html)
-				' Convert.ToInt32 throws unless the hidden field holds a number.
-				command.Parameters.Add("nid", Convert.ToInt32(EditedNews.Value))
-			End If
 			Try
+				If EditedNews.Value = String.Empty Then
+					' OleDb binds parameters by position, so they are added in the order their
+					' placeholders appear.
+					command = New OleDbCommand("INSERT INTO News (NewsDate, NewsText) VALUES (Now(), @content)", cnn)
+					command.Parameters.Add("content", NewsEditor.Html)
+				Else
+					command = New OleDbCommand("UPDATE News SET NewsDate = Now(), NewsText = @content WHERE NewsID = @nid", cnn)
+					command.Parameters.Add("content", NewsEditor.Html)
+					' Convert.ToInt32 throws unless the hidden field holds a number.
+					command.Parameters.Add("nid", Convert.ToInt32(EditedNews.Value))
+				End If
 				command.ExecuteNonQuery()
-			Catch ex As Exception
+			Finally
+				cnn.Close()
 			End Try
-			cnn.Close()
 			' Requesting the same URL again reloads the page as a fresh first request, so the grid
 			' is re-read.
 			Response.Redirect(Request.Url.PathAndQuery)
@@ -63,8 +63,11 @@ Namespace SaveInDatabase
 				Dim command As New OleDbCommand("DELETE FROM News WHERE NewsID = @nid", cnn)
 				' Cell 0 holds the row's NewsID as text.
 				command.Parameters.Add("nid", args.Item.Cells(0).Text)
-				command.ExecuteNonQuery()
-				cnn.Close()
+				Try
+					command.ExecuteNonQuery()
+				Finally
+					cnn.Close()
+				End Try
 			ElseIf args.CommandName = "Edit" Then
 				Dim command As New OleDbCommand("SELECT NewsText FROM News WHERE NewsID = @nid", cnn)
 				command.Parameters.Add("nid", args.Item.Cells(0).Text)

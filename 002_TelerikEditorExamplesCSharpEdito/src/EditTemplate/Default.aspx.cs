@@ -105,10 +105,12 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.EditTemplate
 			}
 			catch (Exception ex)
 			{
-				conn.Close();
 				throw new Exception("If you encounter problems, make sure the ASPNET system process has write privileges for the directory.", ex);
 			}
-			conn.Close();
+			finally
+			{
+				conn.Close();
+			}
 
 			MyDataGrid.EditItemIndex = -1;
 

@@ -22,7 +22,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.Default
 
 		private void RadioButtonListToolsFile_SelectedIndexChanged(object sender, System.EventArgs e)
 		{
-			switch (((ListControl)RadioButtonListToolsFile).SelectedItem.Value)
+			switch (RadioButtonListToolsFile.SelectedItem.Value)
 				{
 					case "FullSet":
 					{
@@ -58,7 +58,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.Default
 		/// </summary>
 		private void InitializeComponent()
 		{    
-			((System.Web.UI.WebControls.ListControl)RadioButtonListToolsFile).SelectedIndexChanged += new System.EventHandler(RadioButtonListToolsFile_SelectedIndexChanged);
+			RadioButtonListToolsFile.SelectedIndexChanged += new System.EventHandler(RadioButtonListToolsFile_SelectedIndexChanged);
 			this.Load += new System.EventHandler(this.Page_Load);
 		}
 		#endregion

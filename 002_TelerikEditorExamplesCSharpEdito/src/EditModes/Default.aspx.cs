@@ -22,7 +22,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.EditModes
 
 		private void RadioButtonListEditMode_SelectedIndexChanged(object sender, System.EventArgs e)
 		{
-			switch (((ListControl)RadioButtonListEditMode).SelectedItem.Value)
+			switch (RadioButtonListEditMode.SelectedItem.Value)
 				{
 					case "Editable":
 					{
@@ -60,7 +60,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.EditModes
 		/// </summary>
 		private void InitializeComponent()
 		{    
-			((System.Web.UI.WebControls.ListControl)RadioButtonListEditMode).SelectedIndexChanged += new System.EventHandler(RadioButtonListEditMode_SelectedIndexChanged);
+			RadioButtonListEditMode.SelectedIndexChanged += new System.EventHandler(RadioButtonListEditMode_SelectedIndexChanged);
 			this.Load += new System.EventHandler(this.Page_Load);
 		}
 		#endregion

@@ -71,7 +71,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.SaveInDatabase
 			if (args.CommandName == "Delete")
 			{
 				OleDbCommand command = new OleDbCommand("DELETE FROM News WHERE NewsID = @nid", conn);			
-				command.Parameters.Add("nid", ((TableRow)args.Item).Cells[0].Text);
+				command.Parameters.Add("nid", args.Item.Cells[0].Text);
 				try
 				{
 					command.ExecuteNonQuery();
@@ -84,12 +84,12 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.SaveInDatabase
 			else if (args.CommandName == "Edit")
 			{
 				OleDbCommand command = new OleDbCommand("SELECT NewsText FROM News WHERE NewsID = @nid", conn);			
-				command.Parameters.Add("nid", ((TableRow)args.Item).Cells[0].Text);
+				command.Parameters.Add("nid", args.Item.Cells[0].Text);
 				OleDbDataReader reader = command.ExecuteReader();
 				if (reader.Read())
 				{	
 					this.NewsEditor.Html = reader.GetString(0);
-					this.EditedNews.Value = ((TableRow)args.Item).Cells[0].Text;
+					this.EditedNews.Value = args.Item.Cells[0].Text;
 				}
 				else
 				{

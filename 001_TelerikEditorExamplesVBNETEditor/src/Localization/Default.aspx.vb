@@ -13,7 +13,7 @@ Namespace Localization
         ''' <summary>
         ''' The selected value is used as both the editor language and the label text.
         ''' </summary>
-        Private Sub dropdown_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RadioButtonListLanguage.SelectedIndexChanged
+        Private Sub RadioButtonListLanguage_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles RadioButtonListLanguage.SelectedIndexChanged
             RadEditor1.Language = RadioButtonListLanguage.SelectedItem.Value
             LabelLanguage.Text = RadioButtonListLanguage.SelectedItem.Value
         End Sub

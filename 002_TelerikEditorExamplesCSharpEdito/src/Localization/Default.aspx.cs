@@ -21,7 +21,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.Localization
 		{
 		}
 
-		private void dropdown_SelectedIndexChanged(object sender, System.EventArgs e)
+		private void RadioButtonListLanguage_SelectedIndexChanged(object sender, System.EventArgs e)
 		{
 			RadEditor1.Language = RadioButtonListLanguage.SelectedItem.Value;
 			LabelLanguage.Text = RadioButtonListLanguage.SelectedItem.Value;
@@ -43,7 +43,7 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.Localization
 		/// </summary>
 		private void InitializeComponent()
 		{    
-			RadioButtonListLanguage.SelectedIndexChanged += new EventHandler(dropdown_SelectedIndexChanged);
+			RadioButtonListLanguage.SelectedIndexChanged += new EventHandler(RadioButtonListLanguage_SelectedIndexChanged);
 			this.Load += new System.EventHandler(this.Page_Load);
 		}
 		#endregion

@@ -62,10 +62,10 @@ namespace Telerik.EditorExamplesCSharp.Editor.Examples.ServersideAPI
 				this.RadEditor1.Symbols.Add("€£¥©®™±≠≤≥÷×∞αβγδεζηθικλμνξοπρςστυφχψω");
 												
 				this.RadEditor1.Links.ChildLinks.Clear();
-				Telerik.WebControls.RadEditorUtils.Link tmpLink = RadEditor1.Links.Add("My Links", "");
-				tmpLink.Add("Link 1", "http://google.com");
-				tmpLink.Add("Link 2", "http://yahoo.com");
-				tmpLink.Add("Link 3", "http://vendor.example");
+				Telerik.WebControls.RadEditorUtils.Link myLinks = RadEditor1.Links.Add("My Links", "");
+				myLinks.Add("Link 1", "http://google.com");
+				myLinks.Add("Link 2", "http://yahoo.com");
+				myLinks.Add("Link 3", "http://vendor.example");
 				RadEditor1.Links["My Links"]["Link 3"].Add("RadEditor", "http://www.vendor.example/demos/aspnet/editor/");
 				
 				this.RadEditor1.Snippets.Clear();

@@ -52,7 +52,7 @@ Namespace SaveInDatabase
 		''' </summary>
 		Private Overloads Function CreateConnection() As OleDbConnection
 			Dim cnn As New OleDbConnection
-			cnn.ConnectionString = ("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & (Request.MapPath((TemplateSourceDirectory & "/News.mdb")) & ";User ID=;Password=;"))
+			cnn.ConnectionString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & Request.MapPath(TemplateSourceDirectory & "/News.mdb") & ";User ID=;Password=;"
 			cnn.Open()
 			Return cnn
 		End Function

@@ -12,7 +12,7 @@ Namespace ToolbarMode
 		''' dropdown's change handler, which runs after Load, then overrides it.
 		''' </summary>
 		Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-			'setting the initial value for the toolbar mod
+			'setting the initial value for the toolbar mode
 			RadEditor1.ToolbarMode = Telerik.WebControls.EditorToolbarMode.ShowOnFocus
 			RadEditor2.ToolbarMode = Telerik.WebControls.EditorToolbarMode.ShowOnFocus
 			RadEditor3.ToolbarMode = Telerik.WebControls.EditorToolbarMode.ShowOnFocus
